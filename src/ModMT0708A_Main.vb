@@ -84,6 +84,42 @@ Module ModMT0708A_Main
     '-------------------------------------　担当者関係
     Public gobjTanto As clsTANTO.mclsTANTO
 
+    '-------------------------------------　商品・顧客関係
+    Public gobjSyohn As clsSYOHN.mclsSYOHN
+    Public gobjKyaku As clsKYAKU.mclsKYAKU
+
+    ''' <summary>
+    ''' The company name from SNAME (MAIN 999, SUB 0), header slot 1.
+    ''' </summary>
+    Public gstrName As String = ""
+
+    ''' <summary>
+    ''' One row per store and department or maker; built once by SubgdtbMain_Set.
+    ''' </summary>
+    Public gdtbMain As New DataTable
+
+    ''' <summary>
+    ''' The range form's function panel, which the report moves the progress bar on.
+    ''' </summary>
+    Public gcntFP As Frmプリント範囲.cntFP
+
+    '-------------------------------------　ファンクションキーの色
+    Public gcolB表示 As Color = Color.LightSkyBlue
+    Public gcolF表示 As Color = Color.Black
+    Public gcolB即印字 As Color = Color.LightGreen
+    Public gcolF即印字 As Color = Color.Black
+    Public gcolBＰＤＦ As Color = Color.Khaki
+    Public gcolFＰＤＦ As Color = Color.Black
+    Public gcolBＣＳＶ As Color = Color.PaleGoldenrod
+    Public gcolFＣＳＶ As Color = Color.Black
+
+    '-------------------------------------　画面定義
+    Public gudtCommandData(5) As Frmプリント範囲.udtCommandData
+    Public gudt項目Data(28) As Frmプリント範囲.udt項目Data
+    Public gudtチェックボックス項目Data(2) As Frmプリント範囲.udtチェックボックス項目Data
+    Public gudtラジオボックス項目Data(3) As Frmプリント範囲.udtラジオボックス項目Data
+    Public gudt帳票ヘッダー項目Data(4) As Frmプリント範囲.udt帳票ヘッダー項目Data
+
     Public gHeaderTitle As String
 
     '-------------------------------------　商品日計用トランテーブル
@@ -178,6 +214,8 @@ Module ModMT0708A_Main
     Public gintJDateckKBN As Integer
 
     Public gintRbn1_Type As Integer
+    Public gintRbn2_Type As Integer
+    Public gintRbn3_Type As Integer
 
     Public gintKikanFrom As Integer
     Public gintKikanTo As Integer
@@ -192,8 +230,8 @@ Module ModMT0708A_Main
     '①ADD END   2007.08.02
 #End Region
 
-    Public gint棚卸Type As Integer
-    Public gint棚卸補正 As Integer
+    Public gintIni棚卸Type As Integer
+    Public gintIni棚卸補正 As Integer
     Public gint期首 As Integer
     Public gint締日 As Integer
     Public gint数量少数桁 As Integer
@@ -230,5 +268,27 @@ Module ModMT0708A_Main
     Public gstrPass As String                  '②ADD 2009/09/16
 
     Public gintInITanaErrPrint As Integer       '②ADD 2012/06/08
+
+    ''' <summary>
+    ''' Creates the connection, the helper objects and the forms, then runs the hidden main form.
+    ''' </summary>
+    Public Sub Main()
+        mcnnMate = New OracleConnection
+
+        gobjSystm = New clsSYSTM.mclsSYSTM
+        gobjTenpo = New clsTENPO.mclsTENPO
+        gobjBumon = New clsBUMON.mclsBUMON
+        gobjTanto = New clsTANTO.mclsTANTO
+        gobjSyohn = New clsSYOHN.mclsSYOHN
+        gobjKyaku = New clsKYAKU.mclsKYAKU
+        gobjSNAME = New clsSNAME.mclsSNAME
+        gFrmMs_Get = New FrmMs_Get.mFrmMs_Get
+
+        gFrm集計明細 = New Frm集計明細.mFrm集計明細
+        gFrmプリント範囲 = New Frmプリント範囲.mFrmプリント範囲
+        gcntFP = gFrmプリント範囲.CntFP
+
+        Application.Run(New mFrmMT0708A)
+    End Sub
 
 End Module

@@ -748,7 +748,7 @@ Public Class RptMT0708A_Out
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
                     '自由指定
-                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 10 Then
+                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 11 Then
 
                         intJ += 1
 

@@ -2254,4 +2254,43 @@ Public Class mFrmMT0708A
 
 #End Region
 
+#Region "名称取得"
+    ''' <summary>
+    ''' Header slot 1 gets the company name of SNAME (MAIN 999, SUB 0); not found leaves it as it is.
+    ''' </summary>
+    Private Sub subGetSnameNM()
+        With gobjSNAME
+            .mudtSNAME(0).mintKAISYA = gintIni会社
+            .mudtSNAME(0).mintMAIN = 999
+            .mudtSNAME(0).mlngSUB = 0
+            If .fncその他名_get() = True Then
+                gstrName = .mudtSNAME(0).mstrNM
+                gFrmプリント範囲.CntHP.mcntHP_NAME(1) = gstrName
+                gFrmプリント範囲.CntHP.mcntHP_Disp()
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' A code that is not in the master gives "".
+    ''' </summary>
+    Private Function FncTenpo_Nm_Get(ByVal intTenpo As Integer) As String
+        gobjTenpo.mudtTENPO(0).mintTENPO = intTenpo
+        If gobjTenpo.fnc店舗_get() = True Then Return gobjTenpo.mudtTENPO(0).mstrNM
+        Return ""
+    End Function
+
+    Private Function fncBUMON_Nm_Get(ByVal intBumon As Integer) As String
+        gobjBumon.mudtBUMON(0).mintBUMON = intBumon
+        If gobjBumon.fnc部門_get() = True Then Return gobjBumon.mudtBUMON(0).mstrNM
+        Return ""
+    End Function
+
+    Private Function fncMAKER_Nm_Get(ByVal lngMaker As Long) As String
+        gFrmMs_Get.mudtMAKER(0).mlngMAKER = lngMaker
+        If gFrmMs_Get.fncメーカー_get() = True Then Return gFrmMs_Get.mudtMAKER(0).mstrNM
+        Return ""
+    End Function
+#End Region
+
 End Class
