@@ -18,7 +18,10 @@ Namespace clsTANTO
         Public mudtTANTO(0) As udtTANTO
 
         Public Function fnc担当者_get() As Boolean
-            Throw New NotImplementedException()
+            Dim row As DataRow = clsCommDB.fncDBRow(mcnnMate, "SELECT NM FROM TANTO WHERE TANTO = :K0", mudtTANTO(0).mlngTANTO)
+            If row Is Nothing Then Return False
+            mudtTANTO(0).mstrNM = row("NM").ToString
+            Return True
         End Function
 
     End Class
