@@ -101,6 +101,52 @@ Public Class CommonTests
         Assert.False(objDB.pfcCSV_Write_Item("MT0708A", False, "x"))
     End Sub
 
+    ''' <summary>
+    ''' Shows the save dialog and, from a timer, answers it as a user would: types strName and
+    ''' presses Save, or presses Cancel when strName is Nothing.
+    ''' </summary>
+    Private Shared Sub AnswerSaveDialog(ByVal objDB As clsCommDB.mclsCommDB, ByVal strName As String)
+        Dim tmr As New Timer With {.Interval = 300}
+        AddHandler tmr.Tick,
+            Sub()
+                For Each frm As Form In Application.OpenForms
+                    If frm.Text <> objDB.mstrCSV_Write_Title Then Continue For
+                    tmr.Stop()
+                    If strName Is Nothing Then
+                        frm.CancelButton.PerformClick()
+                    Else
+                        For Each ctl As Control In frm.Controls
+                            If TypeOf ctl Is ComboBox AndAlso ctl.Text = objDB.mstrCSV_Write_Name Then ctl.Text = strName
+                        Next
+                        CType(frm.AcceptButton, Button).PerformClick()
+                    End If
+                    Exit For
+                Next
+            End Sub
+        tmr.Start()
+        objDB.pfcCSV_Write_Main()
+        tmr.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub CsvWriteMain_GivesStatusZeroOneOrTwoAndTheChosenFileAndFolder()
+        Dim strDir As String = NewDir()
+        Dim objDB As New clsCommDB.mclsCommDB With {.mstrCSV_Write_Title = "棚卸合計表ＣＳＶ書出し",
+            .mstrCSV_Write_Path = strDir, .mstrCSV_Write_Name = "棚卸合計表_MT0708A.csv",
+            .mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV", .mstrCSV_Write_Filter_Chk = ".CSV"}
+
+        AnswerSaveDialog(objDB, Nothing)
+        Assert.Equal(1, objDB.mintCSV_Write_Status)
+
+        AnswerSaveDialog(objDB, "out.txt")
+        Assert.Equal(2, objDB.mintCSV_Write_Status)
+
+        AnswerSaveDialog(objDB, Path.Combine(strDir, "INI", "out.csv"))
+        Assert.Equal(0, objDB.mintCSV_Write_Status)
+        Assert.Equal(Path.Combine(strDir, "INI", "out.csv"), objDB.mstrCSV_Write_File_Name)
+        Assert.Equal(Path.Combine(strDir, "INI"), objDB.mstrCSV_Write_Path)
+    End Sub
+
     <Fact>
     Public Sub SystemAndSnameLookups_FillTheRowOrSayNotFound()
         LoadSample()
