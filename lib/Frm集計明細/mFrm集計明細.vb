@@ -106,14 +106,16 @@ Namespace Frm集計明細
         End Sub
 
         ''' <summary>
-        ''' Every ShowDialog makes the window visible again, so the query is posted from here; the
-        ''' posted call runs once the window is up.
+        ''' Every ShowDialog makes the window visible again, so the query is posted from here. The
+        ''' pending events are let through first so the window is mapped and painted before the
+        ''' query holds the thread (without it Mono shows nothing).
         ''' </summary>
         Private Sub mFrm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
             If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub集計実行))
         End Sub
 
         Private Sub sub集計実行()
+            Application.DoEvents()
             Refresh()
             sub集計()
             Close()
