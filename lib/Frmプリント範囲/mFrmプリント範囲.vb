@@ -94,8 +94,8 @@ Namespace Frmプリント範囲
             ClientSize = New Size(1016, 734)
             Font = New Font("IPAGothic", 10.0F)
             KeyPreview = True
-            CntHP = New Global.Frmプリント範囲.cntHP With {.Dock = DockStyle.Top}
-            CntFP = New Global.Frmプリント範囲.cntFP With {.Dock = DockStyle.Bottom}
+            CntHP = New Global.Frmプリント範囲.cntHP With {.Dock = DockStyle.Top, .TabStop = False}
+            CntFP = New Global.Frmプリント範囲.cntFP With {.Dock = DockStyle.Bottom, .TabStop = False}
             Controls.Add(CntHP)
             Controls.Add(CntFP)
             AddHandler CntFP.FP_Click, AddressOf subFkey_Go
@@ -135,7 +135,7 @@ Namespace Frmプリント範囲
             Next
 
             For g As Integer = 1 To 5
-                mgbx(g) = New GroupBox
+                mgbx(g) = New GroupBox With {.TabIndex = 2000 + g}
                 Controls.Add(mgbx(g))
                 For k As Integer = 1 To 8
                     If g <= 3 Then
@@ -178,16 +178,18 @@ Namespace Frmプリント範囲
                             txt.TabStop = .mintTabStop <> 0
                         Next
                         mtxtFrom(i).Location = New Point(.mintPosX, .mintPosY)
-                        mtxtFrom(i).TabIndex = .mintIndex * 2
+                        ' The definition's order, after the fixed controls and before the groups.
+                        mtxtFrom(i).TabIndex = 1000 + .mintIndex * 2
                         mtxtFrom(i).Visible = blnShow
                         mlblKara(i).Location = New Point(mtxtFrom(i).Right + 6, .mintPosY + 3)
                         mlblKara(i).Visible = blnShow And .mintToTxtFlag = 1
                         mtxtTo(i).Location = New Point(mlblKara(i).Right + 6, .mintPosY)
-                        mtxtTo(i).TabIndex = .mintIndex * 2 + 1
+                        mtxtTo(i).TabIndex = 1001 + .mintIndex * 2
                         mtxtTo(i).Visible = mlblKara(i).Visible
                     End If
                     If mbtn(i) IsNot Nothing Then
                         mbtn(i).SetBounds(.mintPosX, .mintPosY, 100, 26)
+                        mbtn(i).TabIndex = 1000 + .mintIndex * 2
                         mbtn(i).Visible = blnPick
                     End If
                 End With
@@ -292,7 +294,7 @@ Namespace Frmプリント範囲
             If e.KeyCode = Keys.Enter Then
                 e.SuppressKeyPress = True
                 RaiseEvent Frmプリント範囲_TxtIn(CInt(sender.Tag))
-                SelectNextControl(CType(sender, Control), True, True, False, True)
+                SelectNextControl(CType(sender, Control), True, True, True, True)
             End If
         End Sub
 
