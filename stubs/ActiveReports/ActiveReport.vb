@@ -41,8 +41,6 @@ Namespace DataDynamics.ActiveReports
         Inherits ARControl
         Public Property Text As String = ""
         Public Property Font As Font = New Font("IPAGothic", 9)
-        Public Property ForeColor As Color = Color.Black
-        Public Property BackColor As Color = Color.Transparent
         Public Property Alignment As TextAlignment = TextAlignment.Left
     End Class
 
@@ -62,7 +60,6 @@ Namespace DataDynamics.ActiveReports
     Public Class Line
         Inherits ARControl
         Public Property LineWeight As Single = 1
-        Public Property LineColor As Color = Color.Black
     End Class
 
     Public Class Section
@@ -295,15 +292,11 @@ Namespace DataDynamics.ActiveReports
                 If Not c.Visible Then Continue For
                 Dim it As New PageItem With {.Rect = New RectangleF(Margin + c.Left, y + c.Top, c.Width, c.Height)}
                 If TypeOf c Is Line Then
-                    Dim l = CType(c, Line)
-                    it.LineWeight = l.LineWeight
-                    it.Fore = l.LineColor
+                        it.LineWeight = CType(c, Line).LineWeight
                 Else
                     Dim t = CType(c, TextControl)
                     it.Text = t.Text
                     it.Font = t.Font
-                    it.Fore = t.ForeColor
-                    it.Back = t.BackColor
                     it.Align = t.Alignment
                     it.Box = TryCast(c, TextBox)
                     If it.Box IsNot Nothing Then

@@ -48,7 +48,13 @@ Namespace DataDynamics.ActiveReports
                 Dim intNo = 0
                 AddHandler pd.PrintPage,
                     Sub(sender, e)
-                        Draw(e.Graphics, intNo, -e.PageSettings.HardMarginX / 100.0F, -e.PageSettings.HardMarginY / 100.0F, 1)
+                        ' Mono loses text drawn into a layout rectangle on a printer, so the page goes as a 200 dpi picture.
+                        Using bmp As New Bitmap(CInt(ActiveReport.PageWidth * 200), CInt(ActiveReport.PageHeight * 200)), gb = Graphics.FromImage(bmp)
+                            gb.Clear(Color.White)
+                            Draw(gb, intNo, 0, 0, 200)
+                            e.Graphics.PageUnit = GraphicsUnit.Display
+                            e.Graphics.DrawImage(bmp, New RectangleF(-e.PageSettings.HardMarginX, -e.PageSettings.HardMarginY, ActiveReport.PageWidth * 100, ActiveReport.PageHeight * 100))
+                        End Using
                         intNo += 1
                         e.HasMorePages = intNo < Pages.Count
                     End Sub
@@ -57,27 +63,27 @@ Namespace DataDynamics.ActiveReports
             Return True
         End Function
 
-        ''' <summary>Draws page <paramref name="index"/> with its top left at (x, y) inches, <paramref name="scale"/> times its size.</summary>
-        Friend Sub Draw(ByVal g As Graphics, ByVal index As Integer, ByVal x As Single, ByVal y As Single, ByVal scale As Single)
-            g.PageUnit = GraphicsUnit.Point
-            g.PageScale = scale
+        ''' <summary>Draws page <paramref name="index"/> in pixels: its top left at (x, y), <paramref name="dpi"/> pixels an inch.</summary>
+        Friend Sub Draw(ByVal g As Graphics, ByVal index As Integer, ByVal x As Single, ByVal y As Single, ByVal dpi As Single)
+            g.PageUnit = GraphicsUnit.Pixel
             g.TextRenderingHint = Drawing.Text.TextRenderingHint.AntiAlias
             For Each it In Pages(index).Items
-                Dim r As New RectangleF((x + it.Rect.X) * 72, (y + it.Rect.Y) * 72, it.Rect.Width * 72, it.Rect.Height * 72)
+                Dim r As New RectangleF(x + it.Rect.X * dpi, y + it.Rect.Y * dpi, it.Rect.Width * dpi, it.Rect.Height * dpi)
                 If it.Back.A <> 0 Then
                     Using b As New SolidBrush(it.Back)
                         g.FillRectangle(b, r)
                     End Using
                 End If
-                If it.Text Is Nothing AndAlso it.Font Is Nothing AndAlso it.LineWeight > 0 Then
-                    Using p As New Pen(it.Fore, it.LineWeight)
+                If it.Font Is Nothing AndAlso it.LineWeight > 0 Then
+                    Using p As New Pen(it.Fore, it.LineWeight * dpi / 72)
                         g.DrawLine(p, r.Left, r.Top, r.Right, r.Bottom)
                     End Using
-                ElseIf it.Font IsNot Nothing Then
-                    Using b As New SolidBrush(it.Fore), sf As New StringFormat(StringFormatFlags.NoWrap)
+                ElseIf it.Font IsNot Nothing AndAlso it.Text <> "" Then
+                    Using b As New SolidBrush(it.Fore), sf As New StringFormat(StringFormatFlags.NoWrap),
+                          f As New Font(it.Font.FontFamily, it.Font.SizeInPoints * dpi / 72, it.Font.Style, GraphicsUnit.Pixel)
                         sf.Alignment = CType(it.Align, StringAlignment)
                         sf.LineAlignment = StringAlignment.Center
-                        g.DrawString(it.Text, it.Font, b, r, sf)
+                        g.DrawString(it.Text, f, b, r, sf)
                     End Using
                 End If
             Next

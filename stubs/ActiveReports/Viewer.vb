@@ -87,7 +87,7 @@ Namespace DataDynamics.ActiveReports.Viewer
             Dim sngPx = Math.Max(1.0F, Math.Min((mpnlPage.Width - 16) / W, (mpnlPage.Height - 16) / H))
             Dim x = (mpnlPage.Width - W * sngPx) / 2, y = (mpnlPage.Height - H * sngPx) / 2
             e.Graphics.FillRectangle(Brushes.White, x, y, W * sngPx, H * sngPx)
-            mDoc.Draw(e.Graphics, mintPage, x / sngPx, y / sngPx, sngPx / e.Graphics.DpiX)
+            mDoc.Draw(e.Graphics, mintPage, x, y, sngPx)
         End Sub
     End Class
 
