@@ -106,20 +106,17 @@ Namespace Frm集計明細
         End Sub
 
         ''' <summary>
-        ''' Every ShowDialog makes the window visible again, so the query is posted from here. The
-        ''' pending events are let through first so the window is mapped and painted before the
-        ''' query holds the thread (without it Mono shows nothing).
+        ''' Shows the progress window, runs the query and closes it again. The window is painted
+        ''' before the query holds the thread.
         ''' </summary>
-        Private Sub mFrm集計明細_VisibleChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Me.VisibleChanged
-            If Visible Then BeginInvoke(New MethodInvoker(AddressOf sub集計実行))
-        End Sub
-
-        Private Sub sub集計実行()
+        Public Shadows Function ShowDialog() As DialogResult
+            Show()
             Application.DoEvents()
             Refresh()
             sub集計()
-            Close()
-        End Sub
+            Hide()
+            Return DialogResult.OK
+        End Function
 
         Private Sub sub集計()
             Dim cmd As New OracleCommand("", gcnnMate)

@@ -1,0 +1,161 @@
+''' <summary>
+''' Runs the built program as its own process, as a user does, in a copy of its folder under the
+''' test's X display, and drives it with xdotool.
+''' </summary>
+Public Class AppRun
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = IO.Path.Combine(IO.Path.GetTempPath(), "mt0708a-" & Guid.NewGuid().ToString("N"))
+    Public Process As Process
+    Public Shared ReadOnly Shift_JIS As Text.Encoding = Text.Encoding.GetEncoding("Shift_JIS")
+
+    Public Sub New()
+        Dim cfg As New IO.DirectoryInfo(AppDomain.CurrentDomain.BaseDirectory.TrimEnd("/"c))
+        Dim built As String = IO.Path.Combine(TestDb.RepoRoot(), "src", "bin", cfg.Parent.Name, cfg.Name)
+        For Each f As String In IO.Directory.GetFiles(built, "*", IO.SearchOption.AllDirectories)
+            Dim target As String = Folder & f.Substring(built.Length)
+            IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(target))
+            IO.File.Copy(f, target)
+        Next
+        TestDb.LoadSample()
+    End Sub
+
+    Public ReadOnly Property SettingsFile As String
+        Get
+            Return IO.Path.Combine(Folder, "INI", "初期設定.Xml")
+        End Get
+    End Property
+
+    Public ReadOnly Property DefinitionFile As String
+        Get
+            Return IO.Path.Combine(Folder, "INI", "MT0708A_棚卸合計表.Xml")
+        End Get
+    End Property
+
+    ''' <summary>Sets one element of the settings file, as a user editing it would.</summary>
+    Public Sub SetSetting(ByVal name As String, ByVal value As String)
+        Dim doc As New Xml.XmlDocument
+        doc.Load(SettingsFile)
+        doc.DocumentElement(name).InnerText = value
+        Using w As New IO.StreamWriter(SettingsFile, False, Shift_JIS)
+            doc.Save(w)
+        End Using
+    End Sub
+
+    Public Function Setting(ByVal name As String) As String
+        Dim doc As New Xml.XmlDocument
+        doc.Load(SettingsFile)
+        Return doc.DocumentElement(name).InnerText
+    End Function
+
+    ''' <summary>Starts the program and waits for the range form.</summary>
+    Public Function Start(Optional ByVal window As String = "MT0708A棚卸合計表") As String
+        Dim psi As New ProcessStartInfo("mono", "MT0708A.exe") With {.WorkingDirectory = Folder, .UseShellExecute = False}
+        psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        Process = Diagnostics.Process.Start(psi)
+        If window Is Nothing Then Return Nothing
+        Return WaitWindow(window)
+    End Function
+
+    ''' <summary>
+    ''' The id of the first visible window whose name holds the text, or Nothing after the timeout.
+    ''' Mono's WM_NAME is mangled for Japanese, so the names are read with getwindowname.
+    ''' </summary>
+    Public Function FindWindow(ByVal name As String, Optional ByVal seconds As Integer = 20) As String
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do
+            Dim ids() As String = Xdo("search --onlyvisible --name .").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+            Dim names() As String = Xdo("search --onlyvisible --name . getwindowname %@").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+            If ids.Length = names.Length Then
+                For i As Integer = 0 To ids.Length - 1
+                    If names(i).Contains(name) Then
+                        Threading.Thread.Sleep(700)
+                        Return ids(i)
+                    End If
+                Next
+            End If
+            Threading.Thread.Sleep(300)
+        Loop While Now < limit
+        Return Nothing
+    End Function
+
+    Public Function WaitWindow(ByVal name As String, Optional ByVal seconds As Integer = 30) As String
+        Dim id As String = FindWindow(name, seconds)
+        Assert.True(id IsNot Nothing, "no window " & name)
+        Return id
+    End Function
+
+    ''' <summary>
+    ''' Focuses the window and sends it keys, e.g. "F5", "shift+F1", "Return". Mono misses a Shift
+    ''' that comes with the key in one event, so Shift is held down around it.
+    ''' </summary>
+    Public Sub Key(ByVal window As String, ByVal ParamArray keys() As String)
+        Xdo("windowfocus --sync " & window)
+        For Each k As String In keys
+            If k.StartsWith("shift+") Then
+                Xdo("keydown shift")
+                Threading.Thread.Sleep(300)
+                Xdo("key " & k.Substring(6))
+                Threading.Thread.Sleep(300)
+                Xdo("keyup shift")
+            Else
+                Xdo("key " & k)
+            End If
+            Threading.Thread.Sleep(300)
+        Next
+    End Sub
+
+    Public Sub Type(ByVal window As String, ByVal text As String)
+        Xdo("windowfocus --sync " & window)
+        Xdo("type --delay 40 " & Quote(text))
+        Threading.Thread.Sleep(300)
+    End Sub
+
+    ''' <summary>Chooses a file in the save dialog of that title: the full path, then Enter.</summary>
+    Public Sub SaveAs(ByVal title As String, ByVal file As String)
+        Dim dialog As String = WaitWindow(title)
+        Key(dialog, "ctrl+a")
+        Type(dialog, file)
+        Key(dialog, "Return")
+    End Sub
+
+    Public Function WaitFile(ByVal file As String, Optional ByVal seconds As Integer = 30) As Boolean
+        Dim limit As Date = Now.AddSeconds(seconds)
+        Do Until IO.File.Exists(file) AndAlso New IO.FileInfo(file).Length > 0
+            If Now > limit Then Return False
+            Threading.Thread.Sleep(300)
+        Loop
+        Threading.Thread.Sleep(1000)
+        Return True
+    End Function
+
+    Public Function WaitExit(Optional ByVal seconds As Integer = 20) As Boolean
+        Return Process.WaitForExit(seconds * 1000)
+    End Function
+
+    Public Shared Function Xdo(ByVal args As String) As String
+        Return Run("xdotool", args)
+    End Function
+
+    Public Shared Function Run(ByVal file As String, ByVal args As String) As String
+        Dim psi As New ProcessStartInfo(file, args) With {.UseShellExecute = False, .RedirectStandardOutput = True}
+        Using p As Process = Diagnostics.Process.Start(psi)
+            Dim output As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return output
+        End Using
+    End Function
+
+    Private Shared Function Quote(ByVal s As String) As String
+        Return """" & s & """"
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Process IsNot Nothing AndAlso Not Process.HasExited Then Process.Kill()
+        Try
+            IO.Directory.Delete(Folder, True)
+        Catch
+        End Try
+    End Sub
+
+End Class
