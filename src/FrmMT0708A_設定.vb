@@ -26,7 +26,8 @@ Public Class FrmMT0708A_設定
         For Each strPrinter As String In PrinterSettings.InstalledPrinters
             cboPrinter.Items.Add(strPrinter)
         Next
-        cboPrinter.SelectedItem = gstrPrinterNm
+        ' Until a printer is chosen, F6 prints on the default one.
+        cboPrinter.SelectedItem = If(gstrPrinterNm <> "", gstrPrinterNm, New PrinterSettings().PrinterName)
 
         btnOK.Text = "OK"
         btnOK.SetBounds(220, 64, 85, 30)

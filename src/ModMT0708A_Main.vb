@@ -288,7 +288,13 @@ Module ModMT0708A_Main
         gFrmプリント範囲 = New Frmプリント範囲.mFrmプリント範囲
         gcntFP = gFrmプリント範囲.CntFP
 
-        Application.Run(New mFrmMT0708A)
+        ' The host form is disabled, and Mono ignores Close on a disabled form: once the range form
+        ' has closed, the host is enabled so that its own Close ends the program. Mono's nested
+        ' modal loop takes the host's quit, so the host's close ends the thread's loop itself.
+        Dim frmMain As New mFrmMT0708A
+        AddHandler gFrmプリント範囲.FormClosed, Sub() frmMain.Enabled = True
+        AddHandler frmMain.FormClosed, Sub() Application.ExitThread()
+        Application.Run(frmMain)
     End Sub
 
 End Module

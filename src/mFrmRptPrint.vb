@@ -31,12 +31,18 @@ Public Class mFrmRptPrint
             Case 2
                 mRpt.Document.Printer.PrinterName = gstrPrinterNm
                 mRpt.Document.Print(False, False)
-                BeginInvoke(New MethodInvoker(AddressOf Close))
             Case 3
                 Dim pdf As New DataDynamics.ActiveReports.Export.Pdf.PdfExport
                 pdf.Export(mRpt.Document, gobjCommDB.mstrCSV_Write_File_Name)
-                BeginInvoke(New MethodInvoker(AddressOf Close))
         End Select
+    End Sub
+
+    ''' <summary>
+    ''' Printing and the PDF close the window as soon as it is up (a modal form closes on its
+    ''' DialogResult).
+    ''' </summary>
+    Private Sub mFrmRptPrint_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
+        If gintPrintType <> 1 Then DialogResult = DialogResult.OK
     End Sub
 
     ''' <summary>
