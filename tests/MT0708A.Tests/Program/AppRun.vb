@@ -17,6 +17,9 @@ Public Class AppRun
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(target))
             IO.File.Copy(f, target)
         Next
+        ' Each run starts from the shipped settings and writes its screen definition anew.
+        IO.File.Copy(IO.Path.Combine(TestDb.RepoRoot(), "src", "INI", "初期設定.Xml"), SettingsFile, True)
+        IO.File.Delete(DefinitionFile)
         TestDb.LoadSample()
     End Sub
 
@@ -48,8 +51,17 @@ Public Class AppRun
         Return doc.DocumentElement(name).InnerText
     End Function
 
-    ''' <summary>Starts the program and waits for the range form.</summary>
+    Private Shared mprcWM As Process
+
+    ''' <summary>
+    ''' Starts the program and waits for the range form. A user's desktop has a window manager,
+    ''' and Mono hands the keyboard back after a dialog only with one, so one runs on the display.
+    ''' </summary>
     Public Function Start(Optional ByVal window As String = "MT0708A棚卸合計表") As String
+        If mprcWM Is Nothing Then
+            mprcWM = Diagnostics.Process.Start(New ProcessStartInfo("openbox") With {.UseShellExecute = False})
+            Threading.Thread.Sleep(1000)
+        End If
         Dim psi As New ProcessStartInfo("mono", "MT0708A.exe") With {.WorkingDirectory = Folder, .UseShellExecute = False}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Process = Diagnostics.Process.Start(psi)
@@ -61,26 +73,23 @@ Public Class AppRun
     ''' The id of the first visible window whose name holds the text, or Nothing after the timeout.
     ''' Mono's WM_NAME is mangled for Japanese, so the names are read with getwindowname.
     ''' </summary>
-    Public Function FindWindow(ByVal name As String, Optional ByVal seconds As Integer = 20) As String
+    Public Function FindWindow(ByVal name As String, Optional ByVal seconds As Integer = 20, Optional ByVal exact As Boolean = False) As String
         Dim limit As Date = Now.AddSeconds(seconds)
         Do
-            Dim ids() As String = Xdo("search --onlyvisible --name .").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
-            Dim names() As String = Xdo("search --onlyvisible --name . getwindowname %@").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
-            If ids.Length = names.Length Then
-                For i As Integer = 0 To ids.Length - 1
-                    If names(i).Contains(name) Then
-                        Threading.Thread.Sleep(700)
-                        Return ids(i)
-                    End If
-                Next
-            End If
+            For Each id As String In Xdo("search --onlyvisible --name .").Split({ControlChars.Lf}, StringSplitOptions.RemoveEmptyEntries)
+                Dim strName As String = Xdo("getwindowname " & id).TrimEnd(ControlChars.Lf)
+                If strName = name OrElse (Not exact AndAlso strName.Contains(name)) Then
+                    Threading.Thread.Sleep(700)
+                    Return id
+                End If
+            Next
             Threading.Thread.Sleep(300)
         Loop While Now < limit
         Return Nothing
     End Function
 
-    Public Function WaitWindow(ByVal name As String, Optional ByVal seconds As Integer = 30) As String
-        Dim id As String = FindWindow(name, seconds)
+    Public Function WaitWindow(ByVal name As String, Optional ByVal seconds As Integer = 30, Optional ByVal exact As Boolean = False) As String
+        Dim id As String = FindWindow(name, seconds, exact)
         Assert.True(id IsNot Nothing, "no window " & name)
         Return id
     End Function
@@ -90,7 +99,7 @@ Public Class AppRun
     ''' that comes with the key in one event, so Shift is held down around it.
     ''' </summary>
     Public Sub Key(ByVal window As String, ByVal ParamArray keys() As String)
-        Xdo("windowfocus --sync " & window)
+        Xdo("windowactivate --sync " & window)
         For Each k As String In keys
             If k.StartsWith("shift+") Then
                 Xdo("keydown shift")
@@ -106,9 +115,23 @@ Public Class AppRun
     End Sub
 
     Public Sub Type(ByVal window As String, ByVal text As String)
-        Xdo("windowfocus --sync " & window)
+        Xdo("windowactivate --sync " & window)
         Xdo("type --delay 40 " & Quote(text))
         Threading.Thread.Sleep(300)
+    End Sub
+
+    ''' <summary>Replaces the text of the focused box, then leaves it with Tab.</summary>
+    Public Sub Fill(ByVal window As String, ByVal text As String)
+        Key(window, "End")
+        Xdo("key --repeat 15 BackSpace")
+        Type(window, text)
+        Key(window, "Tab")
+    End Sub
+
+    ''' <summary>Clicks at a point of the window's client area.</summary>
+    Public Sub Click(ByVal window As String, ByVal x As Integer, ByVal y As Integer)
+        Xdo("mousemove --window " & window & " " & x & " " & y & " click 1")
+        Threading.Thread.Sleep(1000)
     End Sub
 
     ''' <summary>Chooses a file in the save dialog of that title: the full path, then Enter.</summary>
