@@ -136,7 +136,7 @@ Public Class AppRun
 
     ''' <summary>Chooses a file in the save dialog of that title: the full path, then Enter.</summary>
     Public Sub SaveAs(ByVal title As String, ByVal file As String)
-        Dim dialog As String = WaitWindow(title)
+        Dim dialog As String = WaitWindow(title, exact:=True)
         Key(dialog, "ctrl+a")
         Type(dialog, file)
         Key(dialog, "Return")

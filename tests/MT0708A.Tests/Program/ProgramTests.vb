@@ -8,7 +8,7 @@ Public Class ProgramTests
     ''' <summary>The CSV the program writes, line by line.</summary>
     Private Shared Function Csv(ByVal app As AppRun, ByVal window As String, ByVal file As String) As String()
         app.Key(window, "F8")
-        app.SaveAs("ＣＳＶ書出し", file)
+        app.SaveAs("棚卸合計表ＣＳＶ書出し", file)
         Assert.True(app.WaitFile(file), "no CSV")
         Return IO.File.ReadAllLines(file, AppRun.Shift_JIS)
     End Function
@@ -51,7 +51,7 @@ Public Class ProgramTests
         Using app As New AppRun
             Dim file As String = IO.Path.Combine(app.Folder, "out.pdf")
             app.Key(app.Start(), "F7")
-            app.SaveAs("ＰＤＦ書出し", file)
+            app.SaveAs("棚卸合計表ＰＤＦ書出し", file)
             Assert.True(app.WaitFile(file), "no PDF")
             Dim text As String = AppRun.Run("pdftotext", file & " -")
             Assert.Contains("本店", text)
@@ -111,14 +111,14 @@ Public Class ProgramTests
             app.Fill(window, "5")
             app.Fill(window, "4")
             app.Key(window, "F8")
-            Assert.Null(app.FindWindow("ＣＳＶ書出し", 5))
+            Assert.Null(app.FindWindow("棚卸合計表ＣＳＶ書出し", 5, exact:=True))
 
             app.Key(window, "F3")
             app.Fill(window, "5")
             app.Fill(window, "5")
             app.Key(window, "F8")
             app.Key(app.WaitWindow("MT0708A", exact:=True), "Return")
-            Assert.Null(app.FindWindow("ＣＳＶ書出し", 3))
+            Assert.Null(app.FindWindow("棚卸合計表ＣＳＶ書出し", 3, exact:=True))
 
             app.Key(window, "F3")
             Dim lines() As String = Csv(app, window, IO.Path.Combine(app.Folder, "out.csv"))
@@ -132,7 +132,7 @@ Public Class ProgramTests
         Using app As New AppRun
             Dim window As String = app.Start()
             app.Key(window, "shift+F1")
-            Dim dialog As String = app.WaitWindow("担当者")
+            Dim dialog As String = app.WaitWindow("担当者", exact:=True)
             app.Type(dialog, "42")
             app.Key(dialog, "Return")
             app.Key(window, "F1")
