@@ -292,7 +292,7 @@ Namespace DataDynamics.ActiveReports
                 If Not c.Visible Then Continue For
                 Dim it As New PageItem With {.Rect = New RectangleF(Margin + c.Left, y + c.Top, c.Width, c.Height)}
                 If TypeOf c Is Line Then
-                        it.LineWeight = CType(c, Line).LineWeight
+                    it.LineWeight = CType(c, Line).LineWeight
                 Else
                     Dim t = CType(c, TextControl)
                     it.Text = t.Text

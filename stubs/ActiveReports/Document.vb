@@ -9,7 +9,6 @@ Namespace DataDynamics.ActiveReports
         Friend Rect As RectangleF
         Friend Text As String      ' Nothing for a line or a fill
         Friend Font As Font
-        Friend Fore As Color = Color.Black
         Friend Back As Color = Color.Transparent
         Friend Align As TextAlignment
         Friend LineWeight As Single
@@ -32,15 +31,10 @@ Namespace DataDynamics.ActiveReports
         ''' <summary>Bookmark text ("\" between levels) and the index of its page.</summary>
         Friend ReadOnly mlstBookmark As New List(Of KeyValuePair(Of String, Integer))
 
-        ''' <summary>Prints every page on Printer.PrinterName, A4 landscape.</summary>
+        ''' <summary>Prints every page on Printer.PrinterName, A4 landscape, without a print dialog.</summary>
         Public Function Print(ByVal showPrintDialog As Boolean, ByVal showPrintProgressDialog As Boolean) As Boolean
             Using pd As New PrintDocument
                 If Printer.PrinterName <> "" Then pd.PrinterSettings.PrinterName = Printer.PrinterName
-                If showPrintDialog Then
-                    Using dlg As New PrintDialog With {.Document = pd}
-                        If dlg.ShowDialog() <> DialogResult.OK Then Return False
-                    End Using
-                End If
                 If Not showPrintProgressDialog Then pd.PrintController = New StandardPrintController
                 Dim ps = pd.DefaultPageSettings
                 ps.Landscape = True
@@ -75,11 +69,11 @@ Namespace DataDynamics.ActiveReports
                     End Using
                 End If
                 If it.Font Is Nothing AndAlso it.LineWeight > 0 Then
-                    Using p As New Pen(it.Fore, it.LineWeight * dpi / 72)
+                    Using p As New Pen(Color.Black, it.LineWeight * dpi / 72)
                         g.DrawLine(p, r.Left, r.Top, r.Right, r.Bottom)
                     End Using
                 ElseIf it.Font IsNot Nothing AndAlso it.Text <> "" Then
-                    Using b As New SolidBrush(it.Fore), sf As New StringFormat(StringFormatFlags.NoWrap),
+                    Using b As New SolidBrush(Color.Black), sf As New StringFormat(StringFormatFlags.NoWrap),
                           f As New Font(it.Font.FontFamily, it.Font.SizeInPoints * dpi / 72, it.Font.Style, GraphicsUnit.Pixel)
                         sf.Alignment = CType(it.Align, StringAlignment)
                         sf.LineAlignment = StringAlignment.Center

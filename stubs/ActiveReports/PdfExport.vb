@@ -39,11 +39,11 @@ Namespace DataDynamics.ActiveReports.Export.Pdf
                             Dim r As New XRect(it.Rect.X * 72, it.Rect.Y * 72, it.Rect.Width * 72, it.Rect.Height * 72)
                             If it.Back.A <> 0 Then gfx.DrawRectangle(New XSolidBrush(XColor.FromArgb(it.Back.ToArgb)), r)
                             If it.Font Is Nothing AndAlso it.LineWeight > 0 Then
-                                gfx.DrawLine(New XPen(XColor.FromArgb(it.Fore.ToArgb), it.LineWeight), r.Left, r.Top, r.Right, r.Bottom)
+                                gfx.DrawLine(New XPen(XColors.Black, it.LineWeight), r.Left, r.Top, r.Right, r.Bottom)
                             ElseIf it.Font IsNot Nothing AndAlso it.Text <> "" Then
                                 Dim f As New XFont(it.Font.Name, it.Font.SizeInPoints, If(it.Font.Bold, XFontStyleEx.Bold, XFontStyleEx.Regular), opt)
                                 Dim sf As New XStringFormat With {.Alignment = CType(it.Align, XStringAlignment), .LineAlignment = XLineAlignment.Center}
-                                gfx.DrawString(it.Text, f, New XSolidBrush(XColor.FromArgb(it.Fore.ToArgb)), r, sf)
+                                gfx.DrawString(it.Text, f, XBrushes.Black, r, sf)
                             End If
                         Next
                     End Using

@@ -73,10 +73,6 @@ Namespace System.Data.OracleClient
             mcnn.Close()
         End Sub
 
-        Public Function CreateCommand() As OracleCommand
-            Return New OracleCommand("", Me)
-        End Function
-
         Public Sub Dispose() Implements IDisposable.Dispose
             mcnn.Dispose()
         End Sub
@@ -94,9 +90,6 @@ Namespace System.Data.OracleClient
         Public Property ParameterName As String
         Public Property Value As Object
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(ByVal name As String, ByVal value As Object)
             ParameterName = name
             Me.Value = value
@@ -105,40 +98,22 @@ Namespace System.Data.OracleClient
 
     Public Class OracleParameterCollection
         Inherits List(Of OracleParameter)
-
-        Public Overloads Function Add(ByVal parameter As OracleParameter) As OracleParameter
-            MyBase.Add(parameter)
-            Return parameter
-        End Function
-
-        Public Function AddWithValue(ByVal name As String, ByVal value As Object) As OracleParameter
-            Return Add(New OracleParameter(name, value))
-        End Function
     End Class
 
     ''' <summary>
     ''' Values go in as :name parameters, which Npgsql takes as they are.
     ''' </summary>
     Public Class OracleCommand
-        Implements IDisposable
-
         Public Property CommandText As String = ""
         Public Property Connection As OracleConnection
         Public ReadOnly Property Parameters As New OracleParameterCollection
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(ByVal commandText As String)
-            Me.CommandText = commandText
-        End Sub
 
         Public Sub New(ByVal commandText As String, ByVal connection As OracleConnection)
             Me.CommandText = commandText
             Me.Connection = connection
         End Sub
 
-        Friend Function ToNpgsql() As NpgsqlCommand
+        Private Function ToNpgsql() As NpgsqlCommand
             Dim cmd As New NpgsqlCommand(CommandText, Connection.mcnn)
             For Each p As OracleParameter In Parameters
                 cmd.Parameters.AddWithValue(p.ParameterName.TrimStart(":"c, "@"c), If(p.Value, DBNull.Value))
@@ -158,21 +133,16 @@ Namespace System.Data.OracleClient
             Return Run(Function(c) c.ExecuteScalar())
         End Function
 
-        Private Function Run(Of T)(ByVal work As Func(Of NpgsqlCommand, T)) As T
+        Friend Function Run(Of T)(ByVal work As Func(Of NpgsqlCommand, T)) As T
             Try
                 Return work(ToNpgsql())
             Catch ex As PostgresException
                 Throw New OracleException(ex.Message, ex)
             End Try
         End Function
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-        End Sub
     End Class
 
     Public Class OracleDataReader
-        Implements IDisposable
-
         Private ReadOnly mrdr As NpgsqlDataReader
 
         Friend Sub New(ByVal reader As NpgsqlDataReader)
@@ -183,38 +153,14 @@ Namespace System.Data.OracleClient
             Return mrdr.Read()
         End Function
 
-        Public ReadOnly Property HasRows As Boolean
-            Get
-                Return mrdr.HasRows
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(ByVal name As String) As Object
-            Get
-                Return mrdr(name)
-            End Get
-        End Property
-
         Default Public ReadOnly Property Item(ByVal ordinal As Integer) As Object
             Get
                 Return mrdr(ordinal)
             End Get
         End Property
 
-        Public Function IsDBNull(ByVal ordinal As Integer) As Boolean
-            Return mrdr.IsDBNull(ordinal)
-        End Function
-
-        Public Function GetOrdinal(ByVal name As String) As Integer
-            Return mrdr.GetOrdinal(name)
-        End Function
-
         Public Sub Close()
             mrdr.Close()
-        End Sub
-
-        Public Sub Dispose() Implements IDisposable.Dispose
-            mrdr.Dispose()
         End Sub
     End Class
 
@@ -225,16 +171,8 @@ Namespace System.Data.OracleClient
             Me.SelectCommand = selectCommand
         End Sub
 
-        Public Sub New(ByVal commandText As String, ByVal connection As OracleConnection)
-            SelectCommand = New OracleCommand(commandText, connection)
-        End Sub
-
         Public Function Fill(ByVal table As DataTable) As Integer
-            Try
-                Return New NpgsqlDataAdapter(SelectCommand.ToNpgsql()).Fill(table)
-            Catch ex As PostgresException
-                Throw New OracleException(ex.Message, ex)
-            End Try
+            Return SelectCommand.Run(Function(c) New NpgsqlDataAdapter(c).Fill(table))
         End Function
     End Class
 
