@@ -126,6 +126,8 @@ Public Class CommonTests
         tmr.Start()
         objDB.pfcCSV_Write_Main()
         tmr.Dispose()
+        ' Lets Mono take the closed dialog off the display, where the program's tests look for theirs.
+        Application.DoEvents()
     End Sub
 
     <Fact>

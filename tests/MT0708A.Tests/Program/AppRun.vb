@@ -120,12 +120,12 @@ Public Class AppRun
         Threading.Thread.Sleep(300)
     End Sub
 
-    ''' <summary>Replaces the text of the focused box, then leaves it with Tab.</summary>
-    Public Sub Fill(ByVal window As String, ByVal text As String)
+    ''' <summary>Replaces the text of the focused box, then leaves it with Tab unless leave is False.</summary>
+    Public Sub Fill(ByVal window As String, ByVal text As String, Optional ByVal leave As Boolean = True)
         Key(window, "End")
         Xdo("key --repeat 15 BackSpace")
         Type(window, text)
-        Key(window, "Tab")
+        If leave Then Key(window, "Tab")
     End Sub
 
     ''' <summary>Clicks at a point of the window's client area.</summary>

@@ -101,17 +101,18 @@ Public Class ProgramTests
     End Sub
 
     ''' <summary>
-    ''' A From above its To blocks output; a range with no rows shows message 15; F3 puts every
-    ''' range back, so the CSV holds every store.
+    ''' A From above its To, still in the box when F8 comes, blocks output with message 17; a range
+    ''' with no rows shows message 15; F3 puts every range back, so the CSV holds every store.
     ''' </summary>
     <Fact>
     Public Sub InputErrorNoDataAndF3()
         Using app As New AppRun
             Dim window As String = app.Start()
             app.Fill(window, "5")
-            app.Fill(window, "4")
+            app.Fill(window, "4", leave:=False)
             app.Key(window, "F8")
-            Assert.Null(app.FindWindow("棚卸合計表ＣＳＶ書出し", 5, exact:=True))
+            app.WaitWindow("入力内容に誤りがあります。", exact:=True)
+            Assert.Null(app.FindWindow("棚卸合計表ＣＳＶ書出し", 2, exact:=True))
 
             app.Key(window, "F3")
             app.Fill(window, "5")

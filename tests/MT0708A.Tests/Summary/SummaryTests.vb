@@ -29,6 +29,7 @@ Public Class SummaryTests
     ''' <summary>Runs the dialog on a fresh sample and returns the table.</summary>
     Private Shared Function Run(ByVal frm As mFrm集計明細) As DataTable
         frm.ShowDialog()
+        Application.DoEvents()
         Assert.False(frm.Visible)
         Assert.Equal(frm.gudtOutTable_1.Rows.Count, frm.gintRowCo)
         Return frm.gudtOutTable_1
