@@ -288,13 +288,18 @@ Module ModMT0708A_Main
         gFrmプリント範囲 = New Frmプリント範囲.mFrmプリント範囲
         gcntFP = gFrmプリント範囲.CntFP
 
-        ' The host form is disabled, and Mono ignores Close on a disabled form: once the range form
-        ' has closed, the host is enabled so that its own Close ends the program. Mono's nested
+        ' The designer disables the host form, and Mono ignores Close on a disabled form: the host
+        ' is enabled before it loads, so that each of its Me.Close() ends the program. Mono's nested
         ' modal loop takes the host's quit, so the host's close ends the thread's loop itself.
         Dim frmMain As New mFrmMT0708A
-        AddHandler gFrmプリント範囲.FormClosed, Sub() frmMain.Enabled = True
+        Dim frmRange As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
+        frmMain.Enabled = True
         AddHandler frmMain.FormClosed, Sub() Application.ExitThread()
         Application.Run(frmMain)
+        ' A message box shown over the range form stays owned by it. Left to Mono's finalizers at
+        ' exit, its Dispose lays the range form out with an already finalized Font; disposing the
+        ' range form while all is alive lets its owned forms go first.
+        frmRange.Dispose()
     End Sub
 
 End Module

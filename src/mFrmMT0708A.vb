@@ -165,6 +165,8 @@ Public Class mFrmMT0708A
 
         '画面定義XMLファイルの読込
         Call subXml_画面定義_Read()
+        ' A definition that can't be read has closed the form, and FormClosed has let the helpers go.
+        If IsDisposed Then Exit Sub
 
         ' The company key is set after clearing and before the fetch. Results are read from index
         ' 0.
@@ -260,6 +262,9 @@ Public Class mFrmMT0708A
     ''' </summary>
     Private Sub FrmMT0708A_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim intI As Integer
+
+        ' Mono raises Shown even when Load has closed the form.
+        If IsDisposed Then Exit Sub
 
         '子画面の場所を設定
         With gFrmプリント範囲

@@ -152,8 +152,9 @@ Public Class AppRun
         Return True
     End Function
 
+    ''' <summary>True when the program ends by itself in time, and ends well (exit code 0).</summary>
     Public Function WaitExit(Optional ByVal seconds As Integer = 20) As Boolean
-        Return Process.WaitForExit(seconds * 1000)
+        Return Process.WaitForExit(seconds * 1000) AndAlso Process.ExitCode = 0
     End Function
 
     Public Shared Function Xdo(ByVal args As String) As String

@@ -171,13 +171,17 @@ Public Class ProgramTests
         Next
     End Sub
 
-    ''' <summary>A definition file that can't be read gives message 90 instead of the range form.</summary>
+    ''' <summary>
+    ''' A definition file that can't be read gives message 90 instead of the range form, and the
+    ''' program ends after it.
+    ''' </summary>
     <Fact>
     Public Sub BrokenScreenDefinitionGivesMessage90()
         Using app As New AppRun
             IO.File.WriteAllText(app.DefinitionFile, "<XmlData><Xml店舗>broken</Xml店舗></XmlData>", AppRun.Shift_JIS)
             app.Start(Nothing)
-            app.WaitWindow("MT0708A", exact:=True)
+            app.Key(app.WaitWindow("MT0708A", exact:=True), "Return")
+            Assert.True(app.WaitExit())
             Assert.Null(app.FindWindow(Title, 1))
         End Using
     End Sub
