@@ -487,7 +487,7 @@ Public Class mFrmMT0708A
                     .txt店舗From.Focus()
                     .txt店舗From.SelectAll()
                 Else
-                    .txt年月日From.Focus()
+                    .txt日付From.Focus()
                     .txt日付From.SelectAll()
                 End If
             Else
@@ -1858,7 +1858,7 @@ Public Class mFrmMT0708A
         If mXml画面定義.Xml年月日５ = Nothing Then
         Else
             strData = Split(mXml画面定義.Xml年月日５, ",")
-            sub各項目定義変換処理(strData, 23)
+            sub各項目定義変換処理(strData, 24)
         End If
         If mXml画面定義.Xml店舗１ = Nothing Then
         Else
@@ -1868,7 +1868,7 @@ Public Class mFrmMT0708A
         If mXml画面定義.Xmlテンダー = Nothing Then
         Else
             strData = Split(mXml画面定義.Xmlテンダー, ",")
-            sub各項目定義変換処理(strData, 23)
+            sub各項目定義変換処理(strData, 28)
         End If
 
         'チェックボックス
