@@ -539,7 +539,7 @@ Public Class RptMT0708A_Out
 
             ' Type 1 to 8 chooses which option name is appended after the group name and two
             ' spaces. Any other value leaves lbl11 visible with its layout text.
-            Select Case CInt(gintRbn2_Type)
+            Select Case gintRbn2_Type
                 'レジ
                 Case 1
                     Me.lbl11.Text = gudtラジオボックス項目Data(intN).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(intN).mstrchkNm1
@@ -567,7 +567,7 @@ Public Class RptMT0708A_Out
             lbl12.Visible = True
             ' Same rule as lbl11: a gintRbn1_Type outside 1 to 8 keeps the layout text while the
             ' label is still made visible.
-            Select Case CInt(gintRbn1_Type)
+            Select Case gintRbn1_Type
                 'レジ
                 Case 1
                     Me.lbl12.Text = gudtラジオボックス項目Data(intN).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(intN).mstrchkNm1
@@ -600,7 +600,7 @@ Public Class RptMT0708A_Out
         intN = 3
         If gudtラジオボックス項目Data(intN).mintFlag = 1 Then
             lbl13.Visible = True
-            Select Case CInt(gintRbn3_Type)
+            Select Case gintRbn3_Type
                 'レジ
                 Case 1
                     Me.lbl13.Text = gudtラジオボックス項目Data(intN).mstrGbxNm & Space(2) & gudtラジオボックス項目Data(intN).mstrchkNm1
