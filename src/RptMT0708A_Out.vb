@@ -717,12 +717,12 @@ Public Class RptMT0708A_Out
     Private Sub Sub検索条件格納(ByRef dtbTitle As DataTable, ByRef intJ As Integer)
 
         Dim drow As DataRow
-        Dim d As Frmプリント範囲.mFrmプリント範囲
+        Dim mFrmPrint As Frmプリント範囲.mFrmプリント範囲
 
         ' Items 24 to 26 and 28 have no Case, so they never reach the header.
         For i As Integer = 1 To 28
 
-            d = gFrmプリント範囲
+            mFrmPrint = gFrmプリント範囲
 
 
             Select Case i
@@ -731,30 +731,30 @@ Public Class RptMT0708A_Out
                     ' The store row is added either when its item is checked or when gintIni処理店舗
                     ' is not 99999. The To part is filled only at 99999; otherwise TOFLAG keeps
                     ' its default 0 and only the From value prints.
-                    If d.gudt項目Data(i).mintFlag = 1 Or gintIni処理店舗 <> 99999 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Or gintIni処理店舗 <> 99999 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt店舗From.Text 'from
                         '(TO)
                         If gintIni処理店舗 = 99999 Then
                             drow("TO") = gFrmプリント範囲.txt店舗To.Text
-                            drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                            drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
                         End If
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
                     '自由指定
-                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 11 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 10 Or mFrmPrint.gudt項目Data(i).mintFlag = 11 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = "自由選択" 'from
                         '(TO)
 
@@ -773,30 +773,30 @@ Public Class RptMT0708A_Out
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt年月From.Text 'from
                         '(TO)
                         drow("TO") = gFrmプリント範囲.txt年月To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
 
                 Case 3  '日付
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt日付From.Text 'from
                         '(TO)
                         If gFrmプリント範囲.txt日付To.Visible Then
 
                             drow("TO") = gFrmプリント範囲.txt日付To.Text
-                            drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                            drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
                         End If
 
@@ -805,18 +805,18 @@ Public Class RptMT0708A_Out
 
                     '"大分類"
                 Case 4
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt大分類From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt大分類To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -825,18 +825,18 @@ Public Class RptMT0708A_Out
                     '分類
                 Case 5
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt分類From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt分類To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -845,30 +845,30 @@ Public Class RptMT0708A_Out
                     '部門
                 Case 6
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt部門From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt部門To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
                     '自由
-                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 11 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 10 Or mFrmPrint.gudt項目Data(i).mintFlag = 11 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = "自由選択" 'from
                         '(TO)
 
@@ -883,30 +883,30 @@ Public Class RptMT0708A_Out
                     '仕入先
                 Case 7
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt仕入先From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt仕入先To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
                     '自由
-                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 11 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 10 Or mFrmPrint.gudt項目Data(i).mintFlag = 11 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = "自由選択" 'from
                         '(TO)
 
@@ -919,30 +919,30 @@ Public Class RptMT0708A_Out
 
                     'メーカー
                 Case 8
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txtメーカーFrom.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txtメーカーTo.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
                     '自由
-                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 11 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 10 Or mFrmPrint.gudt項目Data(i).mintFlag = 11 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = "自由選択" 'from
                         '(TO)
 
@@ -957,18 +957,18 @@ Public Class RptMT0708A_Out
                     '商品
                 Case 9
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt商品From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt商品To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -976,18 +976,18 @@ Public Class RptMT0708A_Out
 
                     '得意先
                 Case 10
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt得意先From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt得意先To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -995,18 +995,18 @@ Public Class RptMT0708A_Out
 
                     '担当者
                 Case 11
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt担当者From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt担当者To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1014,18 +1014,18 @@ Public Class RptMT0708A_Out
 
                     'クラス
                 Case 12
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txtクラスFrom.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txtクラスTo.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1033,18 +1033,18 @@ Public Class RptMT0708A_Out
 
                     '委託
                 Case 13
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt委託From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt委託To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1052,18 +1052,18 @@ Public Class RptMT0708A_Out
 
                     'レポート
                 Case 14
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txtレポートFrom.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txtレポートTo.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1071,18 +1071,18 @@ Public Class RptMT0708A_Out
 
                     'レジ
                 Case 15
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txtレジFrom.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txtレジTo.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1091,18 +1091,18 @@ Public Class RptMT0708A_Out
                     '品番
                 Case 16
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt品番From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt品番to.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1110,18 +1110,18 @@ Public Class RptMT0708A_Out
                     '"カラー
                 Case 17
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txtカラーFrom.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txtカラーTo.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1129,18 +1129,18 @@ Public Class RptMT0708A_Out
                     '　サイズ
                 Case 18
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txtサイズFrom.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txtサイズTo.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1148,32 +1148,32 @@ Public Class RptMT0708A_Out
 
                     '　季節
                 Case 19
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt季節From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt季節To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
 
                     '自由
-                    If d.gudt項目Data(i).mintFlag = 10 Or d.gudt項目Data(i).mintFlag = 11 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 10 Or mFrmPrint.gudt項目Data(i).mintFlag = 11 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = "自由選択" 'from
                         '(TO)
 
@@ -1186,34 +1186,34 @@ Public Class RptMT0708A_Out
 
                 Case 20  '年月日
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt年月日From.Text 'from
                         '(TO)
                         drow("TO") = gFrmプリント範囲.txt年月日To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
 
                 Case 21  '年月日
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt年月日２From.Text 'from
                         '(TO)
                         drow("TO") = gFrmプリント範囲.txt年月日２To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
@@ -1222,52 +1222,52 @@ Public Class RptMT0708A_Out
 
                 Case 22 '年月日
 
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt年月日３From.Text 'from
                         '(TO)
                         drow("TO") = gFrmプリント範囲.txt年月日３To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
 
                 Case 23  '年月日
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt年月日４From.Text 'from
                         '(TO)
                         drow("TO") = gFrmプリント範囲.txt年月日４To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
 
                 Case 27 '店舗
-                    If d.gudt項目Data(i).mintFlag = 1 Then
+                    If mFrmPrint.gudt項目Data(i).mintFlag = 1 Then
 
                         intJ += 1
 
                         drow = dtbTitle.NewRow
-                        drow("POSY") = d.gudt項目Data(i).mintPosY
-                        drow("NAME") = Replace(d.gudt項目Data(i).mstrName, "*", "") ' 項目名称
+                        drow("POSY") = mFrmPrint.gudt項目Data(i).mintPosY
+                        drow("NAME") = Replace(mFrmPrint.gudt項目Data(i).mstrName, "*", "") ' 項目名称
                         drow("FROM") = gFrmプリント範囲.txt店舗１From.Text 'from
                         '(TO)
 
                         drow("TO") = gFrmプリント範囲.txt店舗１To.Text
-                        drow("TOFLAG") = d.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
+                        drow("TOFLAG") = mFrmPrint.gudt項目Data(i).mintToTxtFlag     'ＴＯフラグ
 
                         dtbTitle.Rows.Add(drow) ' DataTable へ Rowを追加
                     End If
