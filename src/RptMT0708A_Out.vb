@@ -13,7 +13,7 @@ Public Class RptMT0708A_Out
     ''' Counter for alternating shading. It is reset to 0 in DataInitialize and at every GrpFTENPO
     ''' footer.
     ''' </summary>
-    Dim i As Integer = 1
+    Dim mintShadeCnt As Integer = 1
     Dim mintGyo As Integer
     Dim mintDataMax As Integer
     ''' <summary>
@@ -340,7 +340,7 @@ Public Class RptMT0708A_Out
         Fields.Add("DKEI_TANA")
         Fields.Add("UKEI_TANA")
 
-        i = 0
+        mintShadeCnt = 0
         mintPage = 0
         mintGyo = 0
         ' This reset is required. The initializer above starts mintI at 1, and without the reset
@@ -457,16 +457,16 @@ Public Class RptMT0708A_Out
         End If
 
         ' Even counts get White and odd counts get WhiteSmoke. Because the footer resets the
-        ' counter, the first detail row after each GrpFTENPO footer is white. Example: i = 0, 1, 2
+        ' counter, the first detail row after each GrpFTENPO footer is white. Example: 0, 1, 2
         ' gives White, WhiteSmoke, White.
-        If i Mod 2 = 0 Then
+        If mintShadeCnt Mod 2 = 0 Then
             Detail.BackColor = Color.White
         Else
             Detail.BackColor = Color.WhiteSmoke
         End If
 
 
-        i += 1
+        mintShadeCnt += 1
 
     End Sub
 
@@ -481,7 +481,7 @@ Public Class RptMT0708A_Out
 
         ' Resets the shading counter so the next group's first row starts white, however many rows
         ' the previous group had.
-        i = 0
+        mintShadeCnt = 0
 
 
     End Sub
