@@ -367,15 +367,7 @@ Public Class RptMT0708A_Out
 
     Private Sub RptMT0708A_Out2_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
 
-        Dim intFieldCount As Integer
         Dim Row_M As DataRow
-        Dim aItem(0) As Object
-        Dim aComma(0) As Object
-        Dim aHyphen(0) As Object
-        Dim intDispMode As Integer = 0  '印字フラグ
-
-        intFieldCount = gDBTableM.Columns.Count
-        intDispMode = 0
 
         ' mintI is the next row index. Once it passes the last index captured at construction, the
         ' engine is told there are no more records. Example: 3 rows give a maximum of 2, so

@@ -607,8 +607,6 @@ Public Class mFrmMT0708A
     ''' "棚卸合計表_MT0708A.csv".
     ''' </summary>
     Private Sub subＣＳＶ書出処理()
-        Dim strFILE_NAME As String
-
         With gobjCommDB
             If .FncGET_MSG(26, 26) = True Then gFrmプリント範囲.CntFP.mcntFPstrMsg = .mstrMsg_1
         End With
@@ -630,7 +628,6 @@ Public Class mFrmMT0708A
 
         'ローカルアクセス処理
         gobjCommDB.pfcCSV_Write_Main()
-        strFILE_NAME = gobjCommDB.mstrCSV_Write_File_Name
         Select Case gobjCommDB.mintCSV_Write_Status
             Case 0
                 With gobjCommDB
@@ -1425,8 +1422,6 @@ Public Class mFrmMT0708A
     ''' status it returns is 0 only when a target was chosen.
     ''' </summary>
     Private Function subPDFFile_Out() As Integer
-        Dim strFILE_NAME As String   '②ADD 2007.06.09
-
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
 
 
@@ -1438,7 +1433,6 @@ Public Class mFrmMT0708A
 
         'ローカルアクセス処理
         gobjCommDB.pfcCSV_Write_Main()
-        strFILE_NAME = gobjCommDB.mstrCSV_Write_File_Name  '②ADD 2007.06.09
         Select Case gobjCommDB.mintCSV_Write_Status
             Case 0
                 With gobjCommDB
@@ -2113,8 +2107,6 @@ Public Class mFrmMT0708A
     ''' </summary>
     Private Sub SubgdtbMain_Set()
 
-        Dim Colum1 As DataColumn
-
 
         'クリア
         gdtbMain.Clear()
@@ -2129,37 +2121,37 @@ Public Class mFrmMT0708A
         'テーブル作成時
         gdtbMain.PrimaryKey = Key
 
-        Colum1 = gdtbMain.Columns.Add("TNM", GetType(System.String))
+        gdtbMain.Columns.Add("TNM", GetType(System.String))
         gdtbMain.Columns("TNM").DefaultValue = ""
 
-        Colum1 = gdtbMain.Columns.Add("CNM", GetType(System.String))
+        gdtbMain.Columns.Add("CNM", GetType(System.String))
         gdtbMain.Columns("CNM").DefaultValue = ""
 
-        Colum1 = gdtbMain.Columns.Add("KOSU", GetType(Decimal))
+        gdtbMain.Columns.Add("KOSU", GetType(Decimal))
         gdtbMain.Columns("KOSU").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("DKEI", GetType(Decimal))
+        gdtbMain.Columns.Add("DKEI", GetType(Decimal))
         gdtbMain.Columns("DKEI").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("UKEI", GetType(Decimal))
+        gdtbMain.Columns.Add("UKEI", GetType(Decimal))
         gdtbMain.Columns("UKEI").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("IKOSU", GetType(Decimal))
+        gdtbMain.Columns.Add("IKOSU", GetType(Decimal))
         gdtbMain.Columns("IKOSU").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("IDKEI", GetType(Decimal))
+        gdtbMain.Columns.Add("IDKEI", GetType(Decimal))
         gdtbMain.Columns("IDKEI").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("IUKEI", GetType(Decimal))
+        gdtbMain.Columns.Add("IUKEI", GetType(Decimal))
         gdtbMain.Columns("IUKEI").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("KKOSU", GetType(Decimal))
+        gdtbMain.Columns.Add("KKOSU", GetType(Decimal))
         gdtbMain.Columns("KKOSU").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("KDKEI", GetType(Decimal))
+        gdtbMain.Columns.Add("KDKEI", GetType(Decimal))
         gdtbMain.Columns("KDKEI").DefaultValue = 0
 
-        Colum1 = gdtbMain.Columns.Add("KUKEI", GetType(Decimal))
+        gdtbMain.Columns.Add("KUKEI", GetType(Decimal))
         gdtbMain.Columns("KUKEI").DefaultValue = 0
 
 
